@@ -44,9 +44,9 @@ Public Class PrinterSetting
         Dim objWshNetwork As Type
         Dim objNetwork As Object
         Try
-            objWshNetwork = Type.GetTypeFromProgID("WScript.Network")
+            objNetwork = CreateObject("WScript.Network")
 
-            objNetwork = Activator.CreateInstance(objWshNetwork)
+            objWshNetwork = objNetwork.GetType()
 
             ' プリンタをメソッドで設定
             objWshNetwork.InvokeMember("SetDefaultPrinter", _
