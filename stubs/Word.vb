@@ -34,11 +34,7 @@ Namespace Word
         End Sub
 
         Public Function Open(ByVal FileName As String) As Document
-            Dim strFileName As String = LocalPath(FileName)
-            If Not System.IO.File.Exists(strFileName) Then
-                Throw New System.IO.FileNotFoundException(FileName)
-            End If
-            m_objApplication.ActiveDocument = New Document(strFileName)
+            m_objApplication.ActiveDocument = New Document(LocalPath(FileName))
             Return m_objApplication.ActiveDocument
         End Function
     End Class

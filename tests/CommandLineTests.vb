@@ -42,7 +42,7 @@ Public Class CommandLineTests
     Public Sub UnknownPrinterShowsTheMessageThenPrintsOnTheDefault()
         Dim strFolder As String = Reset()
         Using p As Process = Start("F " & Path.Combine(strFolder, "missing.xls") & "," & TextFile(strFolder, "a.txt") & " NoSuchPrinter")
-            Run("xdotool", "search --sync --name DefaultPrinterSetting key Return")
+            Run("timeout", "60 xdotool search --sync --name DefaultPrinterSetting key Return")
             Assert.True(p.WaitForExit(60000), "ZenvaVex did not end")
         End Using
         Assert.Equal({"a.txt"}, Jobs(First))
