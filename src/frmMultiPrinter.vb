@@ -226,7 +226,7 @@ Public Class frmMultiPrinter
                    Or xlsBook.Worksheets(intLoop).Shapes.Count > 0) Then
                     '図形がある場合は印刷されないので、PrintOut関数を直接呼出する
                     If mfnc_blnPrintOutWorkSheet(xlsBook.Worksheets(intLoop)) = False Then
-                        Exit For
+                        Exit Try
                     End If
                 End If
             Next
@@ -237,8 +237,12 @@ Public Class frmMultiPrinter
 
         Catch exc As Exception
         Finally
-            xlsApp.ActiveWorkbook.Close(False)
-            xlsApp.Quit()
+            If xlsApp IsNot Nothing Then
+                If xlsApp.ActiveWorkbook IsNot Nothing Then
+                    xlsApp.ActiveWorkbook.Close(False)
+                End If
+                xlsApp.Quit()
+            End If
             xlsApp = Nothing
         End Try
         Return blnResult

@@ -41,7 +41,7 @@ Public Class CommandLineTests
     <Fact>
     Public Sub UnknownPrinterShowsTheMessageThenPrintsOnTheDefault()
         Dim strFolder As String = Reset()
-        Using p As Process = Start("F " & Path.Combine(strFolder, "missing.xls") & "," & TextFile(strFolder, "a.txt") & " NoSuchPrinter")
+        Using p As Process = Start("F " & TextFile(strFolder, "a.txt") & "," & Path.Combine(strFolder, "missing.xls") & " NoSuchPrinter")
             Run("timeout", "60 xdotool search --sync --name DefaultPrinterSetting key Return")
             Assert.True(p.WaitForExit(60000), "ZenvaVex did not end")
         End Using

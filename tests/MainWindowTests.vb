@@ -13,20 +13,47 @@ Public Class MainWindowTests
         Application.DoEvents()
     End Sub
 
+    Private Shared Function Drop(ByVal objForm As Form, ByVal ParamArray strFiles() As String) As DropFileList
+        Dim objList As DropFileList = DirectCast(objForm.Controls("DropFileList1"), DropFileList)
+        Dim objDrop As New DragEventArgs(New DataObject(DataFormats.FileDrop, strFiles), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+        For Each strEvent As String In {"OnDragEnter", "OnDragDrop"}
+            GetType(Control).GetMethod(strEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objList, {objDrop})
+        Next
+        Return objList
+    End Function
+
     <Fact>
     Public Sub DroppedFilesAreListedThenPrintedOnTheDefault()
         Dim strFolder As String = Reset()
         Dim objForm As frmMultiPrinter = Open()
-        Dim objList As DropFileList = DirectCast(objForm.Controls("DropFileList1"), DropFileList)
-        Dim objData As New DataObject(DataFormats.FileDrop, New String() {TextFile(strFolder, "a.txt"), Workbook(strFolder, "b.xls")})
-        Dim objDrop As New DragEventArgs(objData, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
-        For Each strEvent As String In {"OnDragEnter", "OnDragDrop"}
-            GetType(Control).GetMethod(strEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objList, {objDrop})
-        Next
+        Dim objList As DropFileList = Drop(objForm, TextFile(strFolder, "a.txt"), Workbook(strFolder, "b.xls"))
         Assert.Equal(2, objList.FileName.Length)
         Click(objForm, "cmdPrint")
         Assert.Equal({"a.txt", "b.xls - Data"}, Jobs(First))
         Assert.True(objForm.IsDisposed)
+    End Sub
+
+    ' A workbook that cannot be opened, or whose sheet the printer refuses, fails: the run stops there.
+    <Fact>
+    Public Sub WorkbookThatFailsToPrintStopsThePrintAndLeavesTheWindowOpen()
+        Dim strFolder As String = Reset()
+        Dim strBook As String = Workbook(strFolder, "b.xls")
+        Dim objForm As frmMultiPrinter = Open()
+        Drop(objForm, Path.Combine(strFolder, "missing.xls"), strBook)
+        Click(objForm, "cmdPrint")
+        Assert.Empty(Jobs(First))
+        Assert.False(objForm.IsDisposed)
+        objForm.Close()
+        Run("cupsreject", First)
+        Try
+            objForm = Open()
+            Drop(objForm, strBook)
+            Click(objForm, "cmdPrint")
+            Assert.False(objForm.IsDisposed)
+            objForm.Close()
+        Finally
+            Run("cupsaccept", First)
+        End Try
     End Sub
 
     <Fact>
