@@ -9,12 +9,10 @@ Public Class frmMultiPrinter
 
     Private Sub frmMultiPrinter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strArgs() As String
-        Dim strCommandLine As String
         Dim blnResult As Boolean
         Dim strPrintSetArg() As String
 
-        strCommandLine = Command()
-        strArgs = strCommandLine.Split(New Char() {" "c})
+        strArgs = My.Application.CommandLineArgs.ToArray()
         m_strBeforeDefaultPrinterName = m_objPrintSetting.DefaultPrinterName
         Select Case strArgs.Length
             Case 3

@@ -20,9 +20,9 @@ Public Class CommandLineTests
     <Fact>
     Public Sub FilesPrintOnTheNamedPrinterThenTheDefaultComesBack()
         Dim strFolder As String = Reset()
-        Dim strFiles As String = String.Join(",", TextFile(strFolder, "a.txt"), Workbook(strFolder, "b.xls"), TextFile(strFolder, "c.pdf"))
-        RunToEnd("F " & strFiles & " " & Second)
-        Assert.Equal({"a.txt", "b.xls - Data", "c.pdf"}, Jobs(Second))
+        Dim strFiles As String = String.Join(",", TextFile(strFolder, "a b.txt"), Workbook(strFolder, "b.xls"), TextFile(strFolder, "c.pdf"))
+        RunToEnd("F """ & strFiles & """ " & Second)
+        Assert.Equal({"a b.txt", "b.xls - Data", "c.pdf"}, Jobs(Second))
         Assert.Empty(Jobs(First))
         Assert.Equal(First, DefaultPrinter())
     End Sub
