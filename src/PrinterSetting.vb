@@ -13,7 +13,7 @@ Public Class PrinterSetting
         End Get
         Set(ByVal value As String)
             If mfnc_blnSetDetaultPrinter(value) = False Then
-                Dim ans As String = ""
+                Dim ans As String = value & " を通常使うプリンタに設定できませんでした。"
                 MsgBox(ans, MsgBoxStyle.Exclamation, "DefaultPrinterSetting")
             End If
         End Set

@@ -45,7 +45,7 @@ Public Class frmMultiPrinter
                     arrFileName = strSourceFileName.Split(New Char() {","c})
             End Select
             'ファイルを一つずつ印刷
-            mfunc_blnPrint(arrFileName)
+            blnResult = mfunc_blnPrint(arrFileName)
 
         Catch exc As Exception
         End Try
@@ -57,7 +57,7 @@ Public Class frmMultiPrinter
         Dim strPrinterName As String
         Dim strExt As String
         Dim n As Integer
-        If strFileName.Length > 0 Then
+        If strFileName IsNot Nothing AndAlso strFileName.Length > 0 Then
             For n = 0 To strFileName.Length - 1
                 Try
                     strExt = IO.Path.GetExtension(strFileName(n)).ToLower
@@ -84,6 +84,7 @@ Public Class frmMultiPrinter
                             End If
                     End Select
                 Catch exc As Exception
+                    blnResult = False
                     Console.WriteLine(strFileName(n) & " の印刷に失敗しました。")
                 End Try
             Next
@@ -109,12 +110,13 @@ Public Class frmMultiPrinter
         Dim blnResult As Boolean = False
         Try
             '印刷
-            Dim p As Process = Process.Start("acrord32.exe", _
+            Using p As Process = Process.Start("acrord32.exe", _
                 "/n /p /h """ + strFileName + """")
-            p.WaitForInputIdle()
-            Do
-                p.CloseMainWindow()
-            Loop While (p.WaitForInputIdle(1000) = False)
+                p.WaitForInputIdle()
+                Do
+                    p.CloseMainWindow()
+                Loop While (p.WaitForInputIdle(1000) = False)
+            End Using
             blnResult = True
 
         Catch exc As Exception
