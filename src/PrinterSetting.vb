@@ -12,7 +12,7 @@ Public Class PrinterSetting
             Return mfnc_strDefaultPrinterName()
         End Get
         Set(ByVal value As String)
-            If mfnc_blnSetDetaultPrinter(value) = False Then
+            If mfnc_blnSetDefaultPrinter(value) = False Then
                 Dim ans As String = value & " を通常使うプリンタに設定できませんでした。"
                 MsgBox(ans, MsgBoxStyle.Exclamation, "DefaultPrinterSetting")
             End If
@@ -21,7 +21,7 @@ Public Class PrinterSetting
     End Property
 
     Public Function RecoveryDefaultPrinter() As Boolean
-        RecoveryDefaultPrinter = mfnc_blnSetDetaultPrinter(m_strBeforeDefaultPrinterName)
+        RecoveryDefaultPrinter = mfnc_blnSetDefaultPrinter(m_strBeforeDefaultPrinterName)
     End Function
 
     Private Function mfnc_strDefaultPrinterName() As String
@@ -39,7 +39,7 @@ Public Class PrinterSetting
     End Function
 
 
-    Private Function mfnc_blnSetDetaultPrinter(ByVal strPrinterName As String) As Boolean
+    Private Function mfnc_blnSetDefaultPrinter(ByVal strPrinterName As String) As Boolean
         Dim blnResult As Boolean = False
         Dim objWshNetwork As Type
         Dim objNetwork As Object
