@@ -10,7 +10,6 @@ Public Class frmMultiPrinter
     Private Sub frmMultiPrinter_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strArgs() As String
         Dim blnResult As Boolean
-        Dim strPrintSetArg() As String
 
         strArgs = My.Application.CommandLineArgs.ToArray()
         m_strBeforeDefaultPrinterName = m_objPrintSetting.DefaultPrinterName
@@ -30,8 +29,6 @@ Public Class frmMultiPrinter
         '機能：印刷関数
         Dim blnResult As Boolean = False
         Dim arrFileName() As String
-        Dim arrbefPrinterName() As String
-        Dim intRet As Integer
 
         Try
             'ファイル名の取得
@@ -54,7 +51,6 @@ Public Class frmMultiPrinter
 
     Private Function mfunc_blnPrint(ByVal strFileName() As String) As Boolean
         Dim blnResult As Boolean = False
-        Dim strPrinterName As String
         Dim strExt As String
         Dim n As Integer
         If strFileName IsNot Nothing AndAlso strFileName.Length > 0 Then
